@@ -497,6 +497,15 @@ Public Class Form1
 
     Private Sub webclient_DownloadDataCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
 
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            Timer2.Enabled = False
+            Label2.Visible = False
+            Button1.Enabled = True
+            Button2.Enabled = True
+            MessageBox.Show("Download failed. Please try again. " & If(e.Error Is Nothing, "", e.Error.Message))
+            Return
+        End If
+
         If ApplicationNameLBL.Text = "DordaFen" Then
 
             Dim exePath12 As String = My.Application.Info.DirectoryPath
@@ -692,7 +701,7 @@ Public Class Form1
                 Dim fileName As String = programFilesPath & "\DordaFen_ERP.zip"
                 Dim fileinfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(fileName)
                 If fileinfo.Exists Then
-                    Label1.Text = "40000000" & "    Of   " & fileinfo.Length
+                    Label1.Text = fileinfo.Length & "    Of   " & "40000000"
                 End If
             Else
                 Dim exePathb As String = PathTxt.Text
@@ -700,7 +709,7 @@ Public Class Form1
                 Dim fileName As String = programFilesPath & "\DordaFen_ERP.zip"
                 Dim fileinfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(fileName)
                 If fileinfo.Exists Then
-                    Label1.Text = "40000000" & "    Of   " & fileinfo.Length
+                    Label1.Text = fileinfo.Length & "    Of   " & "40000000"
                 End If
 
             End If
@@ -716,7 +725,7 @@ Public Class Form1
                 Dim fileName As String = programFilesPath & "\SybeZo.zip"
                 Dim fileinfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(fileName)
                 If fileinfo.Exists Then
-                    Label1.Text = "30000000" & "    Of   " & fileinfo.Length
+                    Label1.Text = fileinfo.Length & "    Of   " & "30000000"
                 End If
             Else
                 Dim exePathb As String = PathTxt.Text
@@ -724,7 +733,7 @@ Public Class Form1
                 Dim fileName As String = programFilesPath & "\SybeZo.zip"
                 Dim fileinfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(fileName)
                 If fileinfo.Exists Then
-                    Label1.Text = "30000000" & "    Of   " & fileinfo.Length
+                    Label1.Text = fileinfo.Length & "    Of   " & "30000000"
                 End If
 
             End If

@@ -1,5 +1,8 @@
+Imports System.Diagnostics
 Imports System.IO
 Imports System.IO.Compression
+Imports System.Linq
+Imports System.Reflection
 Imports Xunit
 
 ' Runs against stubs/update-server, started on UPDATE_SERVER_FOLDER (see README.md).
@@ -76,6 +79,31 @@ Public Class UpdateTests
             run.Click("Select Folder", 150, 150)
             UpdatorRun.Xdotool("key End")
             run.Click("OK")
+            run.Click("Update")
+            run.AnswerUntilExit()
+
+            AssertUpdated(run, app, "ERP 64", "POS 64")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FailedDownloadKeepsTheApplicationAndUpdateCanBeTriedAgain()
+        Publish("64", "ERP 64", "POS 64")
+        Using run As New UpdatorRun()
+            Dim app = NewApplication(run.Folder("app"))
+            run.Start(app)
+            ' The update server is unreachable while Update is pressed, then comes back.
+            Process.GetProcessById(CInt(File.ReadAllText("/var/lib/updator-update-server/pid"))).Kill()
+            Try
+                run.Click("Update")
+                run.Click("OK")
+                Assert.False(run.HasExited)
+                Assert.Equal("old ERP", File.ReadAllText(Path.Combine(app, "DordaFen_ERP.exe")))
+            Finally
+                Dim start = GetType(UpdateTests).Assembly.GetCustomAttributes(Of AssemblyMetadataAttribute)().
+                    Single(Function(a) a.Key = "UpdateServerStart").Value
+                Process.Start("bash", start & " " & Served).WaitForExit()
+            End Try
             run.Click("Update")
             run.AnswerUntilExit()
 
