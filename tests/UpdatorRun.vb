@@ -23,7 +23,8 @@ Public NotInheritable Class UpdatorRun
         Return Directory.CreateDirectory(Path.Combine(Home, name)).FullName
     End Function
 
-    ' Copies the build into folder and starts it there; waits for its window.
+    ' Copies the build into folder and starts it there; waits for its window. Now and then Mono can't open
+    ' the X display as it starts ("Could not open display", exit code 1): then it is started once more.
     Public Sub Start(folder As String)
         Dim build = GetType(UpdatorRun).Assembly.GetCustomAttributes(Of AssemblyMetadataAttribute)().
             Single(Function(a) a.Key = "UpdatorBuild").Value
@@ -34,7 +35,12 @@ Public NotInheritable Class UpdatorRun
         info.Environment("HOME") = Home
         info.Environment("MONO_IOMAP") = "all"
         process = Process.Start(info)
-        WaitForWindow("DordaFen Updatoer")
+        Try
+            WaitForWindow("DordaFen Updatoer")
+        Catch ex As InvalidOperationException When process.ExitCode = 1
+            process = Process.Start(info)
+            WaitForWindow("DordaFen Updatoer")
+        End Try
     End Sub
 
     Public ReadOnly Property HasExited As Boolean
