@@ -284,7 +284,7 @@ Public Class Form1
                                 End If
                                 Dim webclient As New System.Net.WebClient
                                 webclient.Headers(System.Net.HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
-                                AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadDataCompleted
+                                AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadFileCompleted
                                 webclient.DownloadFileAsync(New System.Uri(SourceURI), filepath)
 
                             Else
@@ -316,7 +316,7 @@ Public Class Form1
                                     End If
                                     Dim webclient As New System.Net.WebClient
                                     webclient.Headers(System.Net.HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
-                                    AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadDataCompleted
+                                    AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadFileCompleted
                                     webclient.DownloadFileAsync(New System.Uri(SourceURI), filepath4)
 
                                 Else
@@ -359,7 +359,7 @@ Public Class Form1
                                 End If
                                 Dim webclient As New System.Net.WebClient
                                 webclient.Headers(System.Net.HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
-                                AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadDataCompleted
+                                AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadFileCompleted
                                 webclient.DownloadFileAsync(New System.Uri(SourceURI), filepath)
 
                             Else
@@ -391,7 +391,7 @@ Public Class Form1
                                     End If
                                     Dim webclient As New System.Net.WebClient
                                     webclient.Headers(System.Net.HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
-                                    AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadDataCompleted
+                                    AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadFileCompleted
                                     webclient.DownloadFileAsync(New System.Uri(SourceURI), filepath4)
                                 Else
                                     MsgBox("Computer not connected to the internet.")
@@ -439,7 +439,7 @@ Public Class Form1
                             End If
                             Dim webclient As New System.Net.WebClient
                             webclient.Headers(System.Net.HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
-                            AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadDataCompleted
+                            AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadFileCompleted
                             webclient.DownloadFileAsync(New System.Uri(SourceURI), filepath)
 
                         Else
@@ -471,7 +471,7 @@ Public Class Form1
                                 End If
                                 Dim webclient As New System.Net.WebClient
                                 webclient.Headers(System.Net.HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
-                                AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadDataCompleted
+                                AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadFileCompleted
                                 webclient.DownloadFileAsync(New System.Uri(SourceURI), filepath4)
 
                             Else
@@ -495,7 +495,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub webclient_DownloadDataCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
+    Private Sub webclient_DownloadFileCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
 
         If e.Error IsNot Nothing OrElse e.Cancelled Then
             Timer2.Enabled = False
