@@ -30,7 +30,7 @@ Partial Class Form1
         Me.Panel2 = New System.Windows.Forms.Panel()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.Button1 = New System.Windows.Forms.Button()
-        Me.TittleHead = New System.Windows.Forms.Label()
+        Me.TitleHead = New System.Windows.Forms.Label()
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
         Me.RestartBtn = New System.Windows.Forms.Button()
         Me.Timer2 = New System.Windows.Forms.Timer(Me.components)
@@ -80,7 +80,7 @@ Partial Class Form1
         Me.Panel2.Controls.Add(Me.ApplicationNameLBL)
         Me.Panel2.Controls.Add(Me.Label4)
         Me.Panel2.Controls.Add(Me.Button1)
-        Me.Panel2.Controls.Add(Me.TittleHead)
+        Me.Panel2.Controls.Add(Me.TitleHead)
         Me.Panel2.Location = New System.Drawing.Point(-4, -2)
         Me.Panel2.Name = "Panel2"
         Me.Panel2.Size = New System.Drawing.Size(630, 45)
@@ -112,18 +112,18 @@ Partial Class Form1
         Me.Button1.Text = "X"
         Me.Button1.UseVisualStyleBackColor = True
         '
-        'TittleHead
+        'TitleHead
         '
-        Me.TittleHead.AutoSize = True
-        Me.TittleHead.BackColor = System.Drawing.Color.Transparent
-        Me.TittleHead.Font = New System.Drawing.Font("Arial", 15.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.TittleHead.ForeColor = System.Drawing.Color.White
-        Me.TittleHead.Location = New System.Drawing.Point(14, 10)
-        Me.TittleHead.Name = "TittleHead"
-        Me.TittleHead.Size = New System.Drawing.Size(83, 24)
-        Me.TittleHead.TabIndex = 45
-        Me.TittleHead.Text = "Updater"
-        Me.TittleHead.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.TitleHead.AutoSize = True
+        Me.TitleHead.BackColor = System.Drawing.Color.Transparent
+        Me.TitleHead.Font = New System.Drawing.Font("Arial", 15.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.TitleHead.ForeColor = System.Drawing.Color.White
+        Me.TitleHead.Location = New System.Drawing.Point(14, 10)
+        Me.TitleHead.Name = "TitleHead"
+        Me.TitleHead.Size = New System.Drawing.Size(83, 24)
+        Me.TitleHead.TabIndex = 45
+        Me.TitleHead.Text = "Updater"
+        Me.TitleHead.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'Timer1
         '
@@ -262,7 +262,7 @@ Partial Class Form1
     Friend WithEvents Label2 As Label
     Friend WithEvents Panel2 As Panel
     Friend WithEvents Button1 As Button
-    Friend WithEvents TittleHead As Label
+    Friend WithEvents TitleHead As Label
     Friend WithEvents Timer1 As Timer
     Friend WithEvents RestartBtn As Button
     Friend WithEvents Timer2 As Timer
