@@ -278,9 +278,9 @@ Public Class Form1
                                 Dim SourceURI As String = "https://erp-downloads.example/updates/updfiles64/DordaFen_ERP.zip"
                                 Dim exePath2 As String = My.Application.Info.DirectoryPath
                                 Dim filepath As String = Path.Combine(exePath2, "DordaFen_ERP.zip")
-                                Dim file2 As String = Path.GetDirectoryName(filepath)
-                                If Not System.IO.Directory.Exists(file2) Then
-                                    System.IO.Directory.CreateDirectory(file2)
+                                Dim downloadDirectory As String = Path.GetDirectoryName(filepath)
+                                If Not System.IO.Directory.Exists(downloadDirectory) Then
+                                    System.IO.Directory.CreateDirectory(downloadDirectory)
                                 End If
                                 Dim webclient As New System.Net.WebClient
                                 webclient.Headers(System.Net.HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
@@ -309,15 +309,15 @@ Public Class Form1
 
                                     Dim SourceURI As String = "https://erp-downloads.example/updates/updfiles64/DordaFen_ERP.zip"
                                     Dim exePath4 As String = PathTxt.Text
-                                    Dim filepath4 As String = Path.Combine(exePath4, "DordaFen_ERP.zip")
-                                    Dim file4 As String = Path.GetDirectoryName(filepath4)
-                                    If Not System.IO.Directory.Exists(file4) Then
-                                        System.IO.Directory.CreateDirectory(file4)
+                                    Dim filepath As String = Path.Combine(exePath4, "DordaFen_ERP.zip")
+                                    Dim downloadDirectory As String = Path.GetDirectoryName(filepath)
+                                    If Not System.IO.Directory.Exists(downloadDirectory) Then
+                                        System.IO.Directory.CreateDirectory(downloadDirectory)
                                     End If
                                     Dim webclient As New System.Net.WebClient
                                     webclient.Headers(System.Net.HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
                                     AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadFileCompleted
-                                    webclient.DownloadFileAsync(New System.Uri(SourceURI), filepath4)
+                                    webclient.DownloadFileAsync(New System.Uri(SourceURI), filepath)
 
                                 Else
                                     MsgBox("Computer not connected to the internet.")
@@ -353,9 +353,9 @@ Public Class Form1
                                 Dim SourceURI As String = "https://erp-downloads.example/updates/updfiles32/DordaFen_ERP.zip"
                                 Dim exePath2 As String = My.Application.Info.DirectoryPath
                                 Dim filepath As String = Path.Combine(exePath2, "DordaFen_ERP.zip")
-                                Dim file2 As String = Path.GetDirectoryName(filepath)
-                                If Not System.IO.Directory.Exists(file2) Then
-                                    System.IO.Directory.CreateDirectory(file2)
+                                Dim downloadDirectory As String = Path.GetDirectoryName(filepath)
+                                If Not System.IO.Directory.Exists(downloadDirectory) Then
+                                    System.IO.Directory.CreateDirectory(downloadDirectory)
                                 End If
                                 Dim webclient As New System.Net.WebClient
                                 webclient.Headers(System.Net.HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
@@ -384,15 +384,15 @@ Public Class Form1
 
                                     Dim SourceURI As String = "https://erp-downloads.example/updates/updfiles32/DordaFen_ERP.zip"
                                     Dim exePath4 As String = PathTxt.Text
-                                    Dim filepath4 As String = Path.Combine(exePath4, "DordaFen_ERP.zip")
-                                    Dim file4 As String = Path.GetDirectoryName(filepath4)
-                                    If Not System.IO.Directory.Exists(file4) Then
-                                        System.IO.Directory.CreateDirectory(file4)
+                                    Dim filepath As String = Path.Combine(exePath4, "DordaFen_ERP.zip")
+                                    Dim downloadDirectory As String = Path.GetDirectoryName(filepath)
+                                    If Not System.IO.Directory.Exists(downloadDirectory) Then
+                                        System.IO.Directory.CreateDirectory(downloadDirectory)
                                     End If
                                     Dim webclient As New System.Net.WebClient
                                     webclient.Headers(System.Net.HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
                                     AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadFileCompleted
-                                    webclient.DownloadFileAsync(New System.Uri(SourceURI), filepath4)
+                                    webclient.DownloadFileAsync(New System.Uri(SourceURI), filepath)
                                 Else
                                     MsgBox("Computer not connected to the internet.")
                                 End If
@@ -433,9 +433,9 @@ Public Class Form1
                             Dim SourceURI As String = "https://cp-downloads.example/updates/SybeZo.zip"
                             Dim exePath2 As String = My.Application.Info.DirectoryPath
                             Dim filepath As String = Path.Combine(exePath2, "SybeZo.zip")
-                            Dim file2 As String = Path.GetDirectoryName(filepath)
-                            If Not System.IO.Directory.Exists(file2) Then
-                                System.IO.Directory.CreateDirectory(file2)
+                            Dim downloadDirectory As String = Path.GetDirectoryName(filepath)
+                            If Not System.IO.Directory.Exists(downloadDirectory) Then
+                                System.IO.Directory.CreateDirectory(downloadDirectory)
                             End If
                             Dim webclient As New System.Net.WebClient
                             webclient.Headers(System.Net.HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
@@ -464,15 +464,15 @@ Public Class Form1
 
                                 Dim SourceURI As String = "https://cp-downloads.example/updates/SybeZo.zip"
                                 Dim exePath4 As String = PathTxt.Text
-                                Dim filepath4 As String = Path.Combine(exePath4, "SybeZo.zip")
-                                Dim file4 As String = Path.GetDirectoryName(filepath4)
-                                If Not System.IO.Directory.Exists(file4) Then
-                                    System.IO.Directory.CreateDirectory(file4)
+                                Dim filepath As String = Path.Combine(exePath4, "SybeZo.zip")
+                                Dim downloadDirectory As String = Path.GetDirectoryName(filepath)
+                                If Not System.IO.Directory.Exists(downloadDirectory) Then
+                                    System.IO.Directory.CreateDirectory(downloadDirectory)
                                 End If
                                 Dim webclient As New System.Net.WebClient
                                 webclient.Headers(System.Net.HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
                                 AddHandler webclient.DownloadFileCompleted, AddressOf webclient_DownloadFileCompleted
-                                webclient.DownloadFileAsync(New System.Uri(SourceURI), filepath4)
+                                webclient.DownloadFileAsync(New System.Uri(SourceURI), filepath)
 
                             Else
                                 MsgBox("Computer not connected to the internet.")
@@ -508,13 +508,13 @@ Public Class Form1
 
         If ApplicationNameLBL.Text = "DordaFen" Then
 
-            Dim exePath12 As String = My.Application.Info.DirectoryPath
-            Dim appNamePath12 As String = Path.Combine(exePath12, "AppName.dll")
-            If File.Exists(appNamePath12) Then
+            Dim exePath As String = My.Application.Info.DirectoryPath
+            Dim appNamePath As String = Path.Combine(exePath, "AppName.dll")
+            If File.Exists(appNamePath) Then
                 Timer2.Enabled = False
                 Dim programFilesPath As String = My.Application.Info.DirectoryPath
-                Dim filesToDelete1 As String() = {"DordaFen_ERP.exe", "DordaFen_POS.exe"}
-                For Each fileName As String In filesToDelete1
+                Dim filesToDelete As String() = {"DordaFen_ERP.exe", "DordaFen_POS.exe"}
+                For Each fileName As String In filesToDelete
                     Dim filePath As String = Path.Combine(programFilesPath, fileName)
 
                     If File.Exists(filePath) Then
@@ -548,8 +548,8 @@ Public Class Form1
 
                 Timer2.Enabled = False
                 Dim programFilesPath As String = PathTxt.Text
-                Dim filesToDelete1 As String() = {"DordaFen_ERP.exe", "DordaFen_POS.exe"}
-                For Each fileName As String In filesToDelete1
+                Dim filesToDelete As String() = {"DordaFen_ERP.exe", "DordaFen_POS.exe"}
+                For Each fileName As String In filesToDelete
                     Dim filePath As String = Path.Combine(programFilesPath, fileName)
 
                     If File.Exists(filePath) Then
@@ -586,13 +586,13 @@ Public Class Form1
 
         If ApplicationNameLBL.Text = "SybeZo" Then
 
-            Dim exePath12 As String = My.Application.Info.DirectoryPath
-            Dim appNamePath12 As String = Path.Combine(exePath12, "AppName.dll")
-            If File.Exists(appNamePath12) Then
+            Dim exePath As String = My.Application.Info.DirectoryPath
+            Dim appNamePath As String = Path.Combine(exePath, "AppName.dll")
+            If File.Exists(appNamePath) Then
                 Timer2.Enabled = False
                 Dim programFilesPath As String = My.Application.Info.DirectoryPath
-                Dim filesToDelete1 As String() = {"SybeZo.exe"}
-                For Each fileName As String In filesToDelete1
+                Dim filesToDelete As String() = {"SybeZo.exe"}
+                For Each fileName As String In filesToDelete
                     Dim filePath As String = Path.Combine(programFilesPath, fileName)
 
                     If File.Exists(filePath) Then
@@ -625,8 +625,8 @@ Public Class Form1
 
                 Timer2.Enabled = False
                 Dim programFilesPath As String = PathTxt.Text
-                Dim filesToDelete1 As String() = {"SybeZo.exe"}
-                For Each fileName As String In filesToDelete1
+                Dim filesToDelete As String() = {"SybeZo.exe"}
+                For Each fileName As String In filesToDelete
                     Dim filePath As String = Path.Combine(programFilesPath, fileName)
 
                     If File.Exists(filePath) Then
@@ -694,9 +694,9 @@ Public Class Form1
     Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
 
         If ApplicationNameLBL.Text = "DordaFen" Then
-            Dim exePath0 As String = My.Application.Info.DirectoryPath
-            Dim appNamePath0 As String = Path.Combine(exePath0, "AppName.dll")
-            If File.Exists(appNamePath0) Then
+            Dim exePath As String = My.Application.Info.DirectoryPath
+            Dim appNamePath As String = Path.Combine(exePath, "AppName.dll")
+            If File.Exists(appNamePath) Then
                 Dim programFilesPath As String = My.Application.Info.DirectoryPath
                 Dim fileName As String = programFilesPath & "\DordaFen_ERP.zip"
                 Dim fileinfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(fileName)
@@ -718,9 +718,9 @@ Public Class Form1
 
         If ApplicationNameLBL.Text = "SybeZo" Then
 
-            Dim exePath0 As String = My.Application.Info.DirectoryPath
-            Dim appNamePath0 As String = Path.Combine(exePath0, "AppName.dll")
-            If File.Exists(appNamePath0) Then
+            Dim exePath As String = My.Application.Info.DirectoryPath
+            Dim appNamePath As String = Path.Combine(exePath, "AppName.dll")
+            If File.Exists(appNamePath) Then
                 Dim programFilesPath As String = My.Application.Info.DirectoryPath
                 Dim fileName As String = programFilesPath & "\SybeZo.zip"
                 Dim fileinfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(fileName)
