@@ -276,8 +276,7 @@ Public Class Form1
                             If My.Computer.Network.Ping("www.google.com") Then
 
                                 Dim SourceURI As String = "https://erp-downloads.example/updates/updfiles64/DordaFen_ERP.zip"
-                                Dim exePath2 As String = My.Application.Info.DirectoryPath
-                                Dim filepath As String = Path.Combine(exePath2, "DordaFen_ERP.zip")
+                                Dim filepath As String = Path.Combine(exePath, "DordaFen_ERP.zip")
                                 Dim downloadDirectory As String = Path.GetDirectoryName(filepath)
                                 If Not System.IO.Directory.Exists(downloadDirectory) Then
                                     System.IO.Directory.CreateDirectory(downloadDirectory)
@@ -308,8 +307,7 @@ Public Class Form1
                                 If My.Computer.Network.Ping("www.google.com") Then
 
                                     Dim SourceURI As String = "https://erp-downloads.example/updates/updfiles64/DordaFen_ERP.zip"
-                                    Dim exePath4 As String = PathTxt.Text
-                                    Dim filepath As String = Path.Combine(exePath4, "DordaFen_ERP.zip")
+                                    Dim filepath As String = Path.Combine(exePath3, "DordaFen_ERP.zip")
                                     Dim downloadDirectory As String = Path.GetDirectoryName(filepath)
                                     If Not System.IO.Directory.Exists(downloadDirectory) Then
                                         System.IO.Directory.CreateDirectory(downloadDirectory)
@@ -351,8 +349,7 @@ Public Class Form1
                             If My.Computer.Network.Ping("www.google.com") Then
 
                                 Dim SourceURI As String = "https://erp-downloads.example/updates/updfiles32/DordaFen_ERP.zip"
-                                Dim exePath2 As String = My.Application.Info.DirectoryPath
-                                Dim filepath As String = Path.Combine(exePath2, "DordaFen_ERP.zip")
+                                Dim filepath As String = Path.Combine(exePath, "DordaFen_ERP.zip")
                                 Dim downloadDirectory As String = Path.GetDirectoryName(filepath)
                                 If Not System.IO.Directory.Exists(downloadDirectory) Then
                                     System.IO.Directory.CreateDirectory(downloadDirectory)
@@ -383,8 +380,7 @@ Public Class Form1
                                 If My.Computer.Network.Ping("www.google.com") Then
 
                                     Dim SourceURI As String = "https://erp-downloads.example/updates/updfiles32/DordaFen_ERP.zip"
-                                    Dim exePath4 As String = PathTxt.Text
-                                    Dim filepath As String = Path.Combine(exePath4, "DordaFen_ERP.zip")
+                                    Dim filepath As String = Path.Combine(exePath3, "DordaFen_ERP.zip")
                                     Dim downloadDirectory As String = Path.GetDirectoryName(filepath)
                                     If Not System.IO.Directory.Exists(downloadDirectory) Then
                                         System.IO.Directory.CreateDirectory(downloadDirectory)
@@ -431,8 +427,7 @@ Public Class Form1
                         If My.Computer.Network.Ping("www.google.com") Then
 
                             Dim SourceURI As String = "https://cp-downloads.example/updates/SybeZo.zip"
-                            Dim exePath2 As String = My.Application.Info.DirectoryPath
-                            Dim filepath As String = Path.Combine(exePath2, "SybeZo.zip")
+                            Dim filepath As String = Path.Combine(exePath, "SybeZo.zip")
                             Dim downloadDirectory As String = Path.GetDirectoryName(filepath)
                             If Not System.IO.Directory.Exists(downloadDirectory) Then
                                 System.IO.Directory.CreateDirectory(downloadDirectory)
@@ -463,8 +458,7 @@ Public Class Form1
                             If My.Computer.Network.Ping("www.google.com") Then
 
                                 Dim SourceURI As String = "https://cp-downloads.example/updates/SybeZo.zip"
-                                Dim exePath4 As String = PathTxt.Text
-                                Dim filepath As String = Path.Combine(exePath4, "SybeZo.zip")
+                                Dim filepath As String = Path.Combine(exePath3, "SybeZo.zip")
                                 Dim downloadDirectory As String = Path.GetDirectoryName(filepath)
                                 If Not System.IO.Directory.Exists(downloadDirectory) Then
                                     System.IO.Directory.CreateDirectory(downloadDirectory)
@@ -704,8 +698,7 @@ Public Class Form1
                     Label1.Text = fileinfo.Length & "    Of   " & "40000000"
                 End If
             Else
-                Dim exePathb As String = PathTxt.Text
-                Dim programFilesPath As String = exePathb
+                Dim programFilesPath As String = PathTxt.Text
                 Dim fileName As String = programFilesPath & "\DordaFen_ERP.zip"
                 Dim fileinfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(fileName)
                 If fileinfo.Exists Then
@@ -728,8 +721,7 @@ Public Class Form1
                     Label1.Text = fileinfo.Length & "    Of   " & "30000000"
                 End If
             Else
-                Dim exePathb As String = PathTxt.Text
-                Dim programFilesPath As String = exePathb
+                Dim programFilesPath As String = PathTxt.Text
                 Dim fileName As String = programFilesPath & "\SybeZo.zip"
                 Dim fileinfo As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(fileName)
                 If fileinfo.Exists Then
